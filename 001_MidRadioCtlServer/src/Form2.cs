@@ -6,7 +6,7 @@ namespace MidRadioCtlServer
 {
 	public partial class Form2
 	{
-		public string strRequestTitle;
+		public string strRequestTitle = "";
 
 		/// <summary>
 		/// Shows the title only when display is enabled; otherwise the call does nothing and the
