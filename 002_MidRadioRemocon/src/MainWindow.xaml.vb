@@ -81,43 +81,43 @@ Partial Public Class MainWindow
 
 #Region "---リモコン処理"
     Private Sub Button2_Click(sender As Object, e As Windows.RoutedEventArgs) Handles Button2.Click
-        SendControl("@9")   'Play/Pause
+        SendControl("@9")   'キーダウン
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As Windows.RoutedEventArgs) Handles Button3.Click
-        SendControl("@8")   'Stop
+        SendControl("@8")   'キーアップ
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As Windows.RoutedEventArgs) Handles Button4.Click
-        SendControl("@11")  '曲送り
+        SendControl("@11")  'テンポダウン
     End Sub
 
     Private Sub Button5_Click(sender As Object, e As Windows.RoutedEventArgs) Handles Button5.Click
-        SendControl("@10")  '曲戻し
+        SendControl("@10")  'テンポアップ
     End Sub
 
     Private Sub Button6_Click(sender As Object, e As Windows.RoutedEventArgs) Handles Button6.Click
-        SendControl("@12")  '早送り
+        SendControl("@12")  'ガイドメロディーOFF
     End Sub
 
     Private Sub Button7_Click(sender As Object, e As Windows.RoutedEventArgs) Handles Button7.Click
-        SendControl("@13")  '早戻し
+        SendControl("@13")  'ガイドメロディー小
     End Sub
 
     Private Sub Button8_Click(sender As Object, e As Windows.RoutedEventArgs) Handles Button8.Click
-        SendControl("@14")  'Volume Up
+        SendControl("@14")  'ガイドメロディー標準
     End Sub
 
     Private Sub Button9_Click(sender As Object, e As Windows.RoutedEventArgs) Handles Button9.Click
-        SendControl("@15")  'Volume Down
+        SendControl("@15")  'ガイドメロディー大
     End Sub
 
     Private Sub Button10_Click(sender As Object, e As Windows.RoutedEventArgs) Handles Button10.Click
-        SendControl("@3")   'Screen Size
+        SendControl("@3")   '曲戻し
     End Sub
 
     Private Sub Button11_Click(sender As Object, e As Windows.RoutedEventArgs) Handles Button11.Click
-        SendControl("@19")  'Misc
+        SendControl("@19")  'フルスクリーン
     End Sub
 
     Private Sub Button13_Click(sender As Object, e As Windows.RoutedEventArgs) Handles Button13.Click
@@ -811,7 +811,7 @@ Partial Public Class MainWindow
     End Sub
 
     Private Function urlEnc(txt As String) As String
-        Dim retstr As String = "", strm, buff As Byte(), strcnt As Integer
+        Dim retstr As String = "", strm As Object, buff As Byte(), strcnt As Integer
         ' Percent-encodes the text as EUC-JP bytes using ADODB.Stream through COM. This needs
         ' ADO to be registered on the machine. Every byte is encoded, including ASCII.
         strm = CreateObject("ADODB.Stream")

@@ -1,0 +1,6 @@
+Class Application
+
+    ' Startup、Exit、DispatcherUnhandledException などのアプリケーション レベルのイベントは、
+    ' このファイルで処理できます。
+
+End Class
