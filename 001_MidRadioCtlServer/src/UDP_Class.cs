@@ -112,9 +112,8 @@ namespace MidRadioCtlServer
 		{
 			if (!string.IsNullOrEmpty(hostname) && !string.IsNullOrEmpty(msg))
 			{
-				// Incoming text is decoded as Shift-JIS, but replies go out as UTF-8, so clients
-				// must read the two encodings separately.
-				byte[] sendBytes = Encoding.UTF8.GetBytes(msg);
+				// Replies go out as Shift-JIS, the encoding that incoming text is decoded with.
+				byte[] sendBytes = System.Text.Encoding.GetEncoding("SHIFT-JIS").GetBytes(msg);
 
 				if (udpClient == null)
 				{

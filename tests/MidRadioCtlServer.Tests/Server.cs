@@ -27,8 +27,8 @@ namespace MidRadioCtlServer.Tests
 						thread.SetApartmentState(ApartmentState.STA);
 						thread.IsBackground = true;
 						thread.Start();
-						Assert.True(SpinWait.SpinUntil(() => (form1 = MyProject.Application.OpenForms.OfType<Form1>().FirstOrDefault()) != null && form1.IsHandleCreated, 20000));
-						form1.Invoke(new Action(() => { }));
+						// Form1's Load ends by starting the UDP listener.
+						Assert.True(SpinWait.SpinUntil(() => (form1 = MyProject.Application.OpenForms.OfType<Form1>().FirstOrDefault()) != null && form1.UDP.GetStatus(), 20000));
 					}
 					return form1;
 				}
