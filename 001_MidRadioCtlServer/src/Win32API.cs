@@ -33,7 +33,7 @@ namespace MidRadioCtlServer
 		[DllImport("user32.dll")]
 		public static extern bool PostMessage(int hWnd, int Msg, int wParam, int lParam);
 
-		[DllImport("kernel32.dll")]
+		[DllImport("kernel32")] // not "kernel32.dll": Mono maps that name to its own library
 		public static extern void OutputDebugString(string lpOutputString);
 
 		//指定したウインドウを前面に出す
