@@ -3,7 +3,6 @@ STUBS := stubs/win32/libuser32.so stubs/win32/libkernel32.so
 SERVER := 001_MidRadioCtlServer/bin/Debug/net48/MidRadioCtlServer.exe
 
 export LD_LIBRARY_PATH := $(CURDIR)/stubs/win32$(if $(LD_LIBRARY_PATH),:$(LD_LIBRARY_PATH))
-export MONO_IOMAP := all
 
 .PHONY: build test server
 
