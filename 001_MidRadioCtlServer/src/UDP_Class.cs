@@ -42,10 +42,12 @@ namespace MidRadioCtlServer
 		//待機開始
 		public void StartUDP()
 		{
-			if (udpClient != null)
+			if (udpClient != null && (udpClient.Client.LocalEndPoint as System.Net.IPEndPoint)?.Port == l_port)
 			{
 				return;
 			}
+			// A client that SendMsg opened only for sending is replaced by the listener.
+			StopUDP();
 
 			System.Net.IPEndPoint localEP = new System.Net.IPEndPoint(System.Net.IPAddress.Any, l_port);
 			udpClient = new System.Net.Sockets.UdpClient(localEP);
@@ -77,6 +79,7 @@ namespace MidRadioCtlServer
 				//Windows XP SP2でUDPポートを強制的に閉じた時に
 				//ICMPエラーが返ってきて例外発生
 				Win32API.OutputDebugString("受信エラー:" + ex.Message + "/" + Conversions.ToString(ex.ErrorCode));
+				udpClient.BeginReceive(new System.AsyncCallback(ReceiveCallback), udpClient);
 				return;
 			}
 			catch (System.ObjectDisposedException)
@@ -92,18 +95,21 @@ namespace MidRadioCtlServer
 			// broadcasts, false removes it.
 			rb = Notify(System.Text.Encoding.GetEncoding("SHIFT-JIS").GetString(rcvBytes));
 
-			if (rb == true)
+			lock (ip_dict)
 			{
-				//IPアドレスを登録する
-				ip_dict[r_IP] = 1;
-			}
-			else
-			{
-				ip_dict.Remove(r_IP);
+				if (rb == true)
+				{
+					//IPアドレスを登録する
+					ip_dict[r_IP] = 1;
+				}
+				else
+				{
+					ip_dict.Remove(r_IP);
+				}
 			}
 
-			// Receiving is re-armed only after a datagram is handled; the early returns above end
-			// the receive loop until StartUDP is called again.
+			// Receiving is re-armed after each datagram and after a receive error; only a closed
+			// socket ends the receive loop.
 			udpClient.BeginReceive(new System.AsyncCallback(ReceiveCallback), udpClient);
 		}
 
@@ -165,12 +171,15 @@ namespace MidRadioCtlServer
 			string mkey;
 			if (msg != "")
 			{
-				// The dictionary is changed from the receive callback on a pool thread, so a
-				// datagram arriving during this loop can break the enumeration.
-				foreach (string key_loopVariable in ip_dict.Keys)
+				// The dictionary is changed from the receive callback on a pool thread, so it is
+				// locked while the loop runs.
+				lock (ip_dict)
 				{
-					mkey = key_loopVariable;
-					SendMsg(mkey, msg);
+					foreach (string key_loopVariable in ip_dict.Keys)
+					{
+						mkey = key_loopVariable;
+						SendMsg(mkey, msg);
+					}
 				}
 			}
 		}
@@ -203,7 +212,10 @@ namespace MidRadioCtlServer
 			//既に登録済みの場合は何もしない
 			if (!string.IsNullOrEmpty(pIP))
 			{
-				ip_dict[pIP] = 1;
+				lock (ip_dict)
+				{
+					ip_dict[pIP] = 1;
+				}
 			}
 		}
 
@@ -213,9 +225,12 @@ namespace MidRadioCtlServer
 			//未登録の場合は何もしない
 			if (!string.IsNullOrEmpty(pIP))
 			{
-				if (ip_dict.ContainsKey(pIP))
+				lock (ip_dict)
 				{
-					ip_dict.Remove(pIP);
+					if (ip_dict.ContainsKey(pIP))
+					{
+						ip_dict.Remove(pIP);
+					}
 				}
 			}
 		}

@@ -2,6 +2,7 @@ using System;
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
+using System.Threading;
 using MidRadioCtlServer.My;
 using Xunit;
 
@@ -30,6 +31,65 @@ namespace MidRadioCtlServer.Tests
 			Post(remote, msg, port);
 			IPEndPoint from = null;
 			return ShiftJis.GetString(remote.Receive(ref from)).Split(',');
+		}
+
+		// A UDP_Class of its own on a spare port; like Form1's, its Notify keeps every sender but one saying @Bye.
+		private static UDP_Class Listener()
+		{
+			return new UDP_Class { LocalPort = 12390, Notify = msg => msg != "@Bye" };
+		}
+
+		[Fact]
+		public void ListenerStartsAfterAMessageWasSent()
+		{
+			var udp = Listener();
+			try
+			{
+				udp.SendMsg("127.0.0.1", "@Hello");
+				udp.StartUDP();
+				using (var remote = Remote(12390))
+				{
+					Post(remote, "@Hello", 12390);
+					Assert.True(SpinWait.SpinUntil(() => udp.GetRemotoCount() == 1, 5000));
+				}
+			}
+			finally
+			{
+				udp.StopUDP();
+			}
+		}
+
+		[Fact]
+		public void StatusGoesOutWhileRemotesComeAndGo()
+		{
+			var udp = Listener();
+			udp.StartUDP();
+			var done = new ManualResetEvent(false);
+			var remotes = new Thread(() =>
+			{
+				using (var remote = new UdpClient(new IPEndPoint(IPAddress.Parse("127.0.0.2"), 0)))
+				{
+					for (int i = 0; !done.WaitOne(0); i++)
+					{
+						Post(remote, i % 2 == 0 ? "@Hello" : "@Bye", 12390);
+					}
+				}
+			});
+			remotes.Start();
+			try
+			{
+				var watch = System.Diagnostics.Stopwatch.StartNew();
+				while (watch.ElapsedMilliseconds < 2000)
+				{
+					udp.AllSendMsg("0,0,2,0,0,0,0,0,");
+				}
+			}
+			finally
+			{
+				done.Set();
+				remotes.Join();
+				udp.StopUDP();
+			}
 		}
 
 		[Fact]
