@@ -77,7 +77,7 @@ namespace MidRadioCtlServer
 			gp = new System.Drawing.Drawing2D.GraphicsPath();
 			// With the default 36pt font the text path starts 50 pixels in from the top-left
 			// corner.
-			gp.AddString(strRequestTitle, new System.Drawing.FontFamily(My.MySettingsProperty.Settings.FontName.Name), (int)My.MySettingsProperty.Settings.FontName.Style, My.MySettingsProperty.Settings.FontName.Size, new System.Drawing.Point(50, 50), System.Drawing.StringFormat.GenericDefault);
+			gp.AddString(strRequestTitle, My.MySettingsProperty.Settings.FontName.FontFamily, (int)My.MySettingsProperty.Settings.FontName.Style, My.MySettingsProperty.Settings.FontName.Size, new System.Drawing.Point(50, 50), System.Drawing.StringFormat.GenericDefault);
 			Pen = new System.Drawing.Pen(My.MySettingsProperty.Settings.FontBorder, 5);
 			e.Graphics.DrawPath(Pen, gp);
 			bru = new System.Drawing.SolidBrush(My.MySettingsProperty.Settings.FontColor);
@@ -85,6 +85,7 @@ namespace MidRadioCtlServer
 			Pen.Dispose();
 
 			bru.Dispose();
+			gp.Dispose();
 
 			e.Graphics.SmoothingMode = oldSmoothingMode;
 			e.Graphics.CompositingQuality = oldCompositingQuality;
