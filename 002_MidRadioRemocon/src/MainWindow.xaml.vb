@@ -482,7 +482,7 @@ Partial Public Class MainWindow
             dat(1) = p1(1)                      '曲名
             dat(2) = name                       'アーティスト名
             dat(3) = p1(0)                      'コード
-            dat(4) = p1(2)                      'リンク
+            dat(4) = p1(3)                      'リンク
 
             lview.Items.Add(LvData(dat))
         Next
@@ -698,10 +698,10 @@ Partial Public Class MainWindow
         kana("や") = 36
         kana("ゆ") = 37
         kana("よ") = 38
-        kana("ゃ") = 30
+        kana("ゃ") = 86
         kana("ゅ") = 39
         kana("ょ") = 40
-        kana("っ") = 20
+        kana("っ") = 68
         kana("ら") = 41
         kana("り") = 42
         kana("る") = 43
@@ -947,6 +947,7 @@ Partial Public Class MainWindow
             ' The page is EUC-JP, and entities are decoded so that the parsing regexes and
             ' InStr markers match plain text.
             html = WebUtility.HtmlDecode(objStreamReader.ReadToEnd)
+            objStreamReader.Close()
 
         Catch ex As System.Exception
             MessageBox.Show(ex.Message)
@@ -1025,7 +1026,7 @@ Partial Public Class MainWindow
         ScreenSize = Val(splmsg(5))
         ReserveSongs = Val(splmsg(6))
         ServerMsg = Val(splmsg(7))
-        songTitle = Val(splmsg(8))
+        songTitle = splmsg(8)
 
         Label2.Content = splmsg(0)
         Label4.Content = splmsg(1)
