@@ -19,7 +19,8 @@ namespace MidRadioCtlServer.Tests
 				edit(dialog);
 				(ok ? dialog.OK_Button : dialog.Cancel_Button).PerformClick();
 			});
-			Assert.True(Server.WaitFor(() => !dialog.Visible));
+			// Mono's ShowDialog destroys the dialog's handle just before it returns to Button1_Click.
+			Assert.True(Server.WaitFor(() => !dialog.IsHandleCreated));
 		}
 
 		[Fact]

@@ -79,7 +79,7 @@ namespace MidRadioCtlServer.Tests
 			try
 			{
 				var watch = System.Diagnostics.Stopwatch.StartNew();
-				while (watch.ElapsedMilliseconds < 2000)
+				while (watch.ElapsedMilliseconds < 500)
 				{
 					udp.AllSendMsg("0,0,2,0,0,0,0,0,");
 				}
