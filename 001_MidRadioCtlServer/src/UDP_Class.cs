@@ -95,17 +95,15 @@ namespace MidRadioCtlServer
 			// broadcasts, false removes it.
 			rb = Notify(System.Text.Encoding.GetEncoding("SHIFT-JIS").GetString(rcvBytes));
 
-			lock (ip_dict)
+			// AddCliant and DelCliant lock the dictionary against AllSendMsg.
+			if (rb == true)
 			{
-				if (rb == true)
-				{
-					//IPアドレスを登録する
-					ip_dict[r_IP] = 1;
-				}
-				else
-				{
-					ip_dict.Remove(r_IP);
-				}
+				//IPアドレスを登録する
+				AddCliant(r_IP);
+			}
+			else
+			{
+				DelCliant(r_IP);
 			}
 
 			// Receiving is re-armed after each datagram and after a receive error; only a closed
