@@ -1,5 +1,4 @@
 using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 using System;
 using System.Collections.Generic;
 using System.Net;
@@ -56,7 +55,7 @@ namespace MidRadioCtlServer
 
 		public bool GetStatus()
 		{
-			return (udpClient != null ? true : false);
+			return udpClient != null;
 		}
 
 		//データを受信したときに呼び出されるメソッド
@@ -78,7 +77,7 @@ namespace MidRadioCtlServer
 			{
 				//Windows XP SP2でUDPポートを強制的に閉じた時に
 				//ICMPエラーが返ってきて例外発生
-				Win32API.OutputDebugString("受信エラー:" + ex.Message + "/" + Conversions.ToString(ex.ErrorCode));
+				Win32API.OutputDebugString("受信エラー:" + ex.Message + "/" + ex.ErrorCode);
 				udpClient.BeginReceive(new System.AsyncCallback(ReceiveCallback), udpClient);
 				return;
 			}
@@ -96,7 +95,7 @@ namespace MidRadioCtlServer
 			rb = Notify(System.Text.Encoding.GetEncoding("SHIFT-JIS").GetString(rcvBytes));
 
 			// AddCliant and DelCliant lock the dictionary against AllSendMsg.
-			if (rb == true)
+			if (rb)
 			{
 				//IPアドレスを登録する
 				AddCliant(r_IP);
@@ -154,7 +153,7 @@ namespace MidRadioCtlServer
 				//クライアントが見つからない時
 				//Windows XP SP2でUDPポートを強制的に閉じた時に
 				//ICMPエラーが返ってきて例外発生
-				Win32API.OutputDebugString("送信エラー:" + ex.Message + "/" + Conversions.ToString(ex.ErrorCode));
+				Win32API.OutputDebugString("送信エラー:" + ex.Message + "/" + ex.ErrorCode);
 			}
 			catch (System.ObjectDisposedException)
 			{
@@ -166,16 +165,14 @@ namespace MidRadioCtlServer
 		//登録ホスト全てに送信する
 		public void AllSendMsg(string msg)
 		{
-			string mkey;
 			if (msg != "")
 			{
 				// The dictionary is changed from the receive callback on a pool thread, so it is
 				// locked while the loop runs.
 				lock (ip_dict)
 				{
-					foreach (string key_loopVariable in ip_dict.Keys)
+					foreach (string mkey in ip_dict.Keys)
 					{
-						mkey = key_loopVariable;
 						SendMsg(mkey, msg);
 					}
 				}
@@ -199,9 +196,7 @@ namespace MidRadioCtlServer
 
 		public string GetReqIP()
 		{
-			string sIP;
-			sIP = r_IP;
-			return sIP;
+			return r_IP;
 		}
 
 		public void AddCliant(string pIP)
@@ -237,9 +232,7 @@ namespace MidRadioCtlServer
 		{
 			get
 			{
-				int RemotePortRet = default;
-				RemotePortRet = r_port;
-				return RemotePortRet;
+				return r_port;
 			}
 			set
 			{
@@ -253,9 +246,7 @@ namespace MidRadioCtlServer
 		{
 			get
 			{
-				int LocalPortRet = default;
-				LocalPortRet = l_port;
-				return LocalPortRet;
+				return l_port;
 			}
 			set
 			{
@@ -276,10 +267,8 @@ namespace MidRadioCtlServer
 						//UDPポートを開く
 						StartUDP();
 					}
-					catch (Exception ex)
+					catch (Exception)
 					{
-						ProjectData.SetProjectError(ex);
-						ProjectData.ClearProjectError();
 					}
 				}
 			}
