@@ -60,7 +60,7 @@ namespace MidRadioCtlServer
 			this.Visible = false;
 
 			// Drops the player out of topmost and gives it focus back once the overlay is gone.
-			Win32API.SetWindowPos((IntPtr)My.MyProject.Forms.Form1.hMidRadioWnd, (IntPtr)(int)Win32API.MENU.HWND_NOTOPMOST, 0, 0, 0, 0, (int)(Win32API.WINPOSFALG.SWP_NOSIZE | Win32API.WINPOSFALG.SWP_NOMOVE));
+			Win32API.SetWindowPos((IntPtr)My.MyProject.Forms.Form1.hMidRadioWnd, (IntPtr)(int)Win32API.INSERTAFTER.HWND_NOTOPMOST, 0, 0, 0, 0, (int)(Win32API.WINPOSFLAG.SWP_NOSIZE | Win32API.WINPOSFLAG.SWP_NOMOVE));
 			Win32API.SetFocusWindow((IntPtr)My.MyProject.Forms.Form1.hMidRadioWnd);
 		}
 

@@ -6,13 +6,13 @@ namespace MidRadioCtlServer
 	//Windows API の宣言
 	internal static class Win32API
 	{
-		public enum MENU
+		public enum INSERTAFTER
 		{
 			HWND_TOPMOST = -1,
 			HWND_NOTOPMOST = -2
 		}
 
-		public enum WINPOSFALG
+		public enum WINPOSFLAG
 		{
 			SWP_NOSIZE = 1,
 			SWP_NOMOVE = 2
