@@ -14,7 +14,7 @@ namespace MidRadioCtlServer
 		/// </summary>
 		public void DispText(string tit)
 		{
-			if (My.MySettingsProperty.Settings.DisplayEnable == true)
+			if (My.MySettingsProperty.Settings.DisplayEnable)
 			{
 				// Stopping first restarts the countdown, so a second request within the display
 				// time gets the full interval again instead of the rest of the first one.
