@@ -266,7 +266,7 @@ Partial Public Class MainWindow
         GetHttp(MakeRevNextURL(pgANow, nowURL))
         ' Mode 6 needs the artist-to-song parser, which takes the artist name from the page
         ' header.
-        If nowSearch <> 6 Then
+        If nowSearch <> SEARCH_ARTIST2SONG Then
             SearchResultList_AddItem(ListView1)
         Else
             ArtistToSongsSearch_AddItem(ListView1)
@@ -276,7 +276,7 @@ Partial Public Class MainWindow
     Private Sub Button17_Click(sender As Object, e As Windows.RoutedEventArgs) Handles Button17.Click
         pgANow += 1
         GetHttp(MakeRevNextURL(pgANow, nowURL))
-        If nowSearch <> 6 Then
+        If nowSearch <> SEARCH_ARTIST2SONG Then
             SearchResultList_AddItem(ListView1)
         Else
             ArtistToSongsSearch_AddItem(ListView1)
@@ -384,15 +384,15 @@ Partial Public Class MainWindow
             Next
         End If
 
-        ' SortDirection is Ascending=0 or Descending=1. Column 3 descending selects the first
-        ' row, and ascending selects the last. Column 2 sorted in either direction reselects
-        ' the previous entry by song, artist and id, or row 0 if it is gone. Otherwise the old
-        ' index is reused. Nothing compares as False, so unsorted columns fall through.
-        If p2(3) = 1 Then
+        ' Column 3 descending selects the first row, and ascending selects the last. Column 2
+        ' sorted in either direction reselects the previous entry by song, artist and id, or row
+        ' 0 if it is gone. Otherwise the old index is reused. Nothing compares as False, so
+        ' unsorted columns fall through.
+        If p2(3) = ListSortDirection.Descending Then
             DataGrid1.SelectedIndex = 0
-        ElseIf p2(3) = 0 Then
+        ElseIf p2(3) = ListSortDirection.Ascending Then
             DataGrid1.SelectedIndex = DataGrid1.Items.Count - 1
-        ElseIf p2(2) = 0 Or p2(2) = 1 Then
+        ElseIf p2(2) = ListSortDirection.Ascending Or p2(2) = ListSortDirection.Descending Then
             DataGrid1.SelectedIndex = I3
         Else
             DataGrid1.SelectedIndex = it1
@@ -720,13 +720,13 @@ Partial Public Class MainWindow
 
     Private kana As New Dictionary(Of String, Integer)
     Private Sub MakeKensakuListView(t As String)
-        ' RadioButton1 selects a song search (nowSearch 3), otherwise an artist search (2).
+        ' RadioButton1 selects a song search, otherwise an artist search.
         ' Paging uses nowSearch.
         If RadioButton1.IsChecked Then
-            nowSearch = 3
+            nowSearch = SEARCH_SONG_STR
             GetHttp(SONG_STR_URL & urlEnc(t))
         Else
-            nowSearch = 2
+            nowSearch = SEARCH_ARTIST_STR
             GetHttp(ARTIST_STR_URL & urlEnc(t))
         End If
     End Sub
@@ -786,7 +786,7 @@ Partial Public Class MainWindow
 
     Private Sub GetRanking()
         pgANow = 1
-        nowSearch = 5
+        nowSearch = SEARCH_RANKING
         GetHttp(RANKING_URL)
         SearchResultList_AddItem(ListView1)
     End Sub
