@@ -331,7 +331,7 @@ Partial Public Class MainWindow
         Dim dat(4) As String, p2 As Integer?() = {0, 0, 0, 0, 0}
         Dim p1 As String()
         Dim it1 As Integer, it2 As Integer
-        Dim key As String, id As Integer, i As Integer, j As Integer
+        Dim key As String, i As Integer, j As Integer
         Dim st1, st2 As Integer
         Dim nEvent As rireki
         Dim I3 As Integer = 0
@@ -421,7 +421,7 @@ Partial Public Class MainWindow
 
     Private Sub SearchResultList_AddItem(lview As ListView)
         Dim ct As ArrayList, dat(4) As String
-        Dim txt As String, pg As Integer, p1 As String(), i As Integer, z As Integer
+        Dim txt As String, pg As Integer, p1 As String(), i As Integer
 
         dat(0) = ""
         dat(1) = ""
@@ -451,7 +451,7 @@ Partial Public Class MainWindow
         Dim txt As String, pg As Integer, p1 As String(), i As Integer, z As Integer
         Dim p As String, name As String
         Dim PtnA(20) As String
-        Dim sp As Integer, ep As Integer, q As String
+        Dim sp As Integer, ep As Integer
 
         dat(0) = ""
         dat(1) = ""
@@ -491,7 +491,7 @@ Partial Public Class MainWindow
 
     Private Sub Artist_AddListBoxItem(lview As ListView)
         Dim ct As ArrayList, dat(4) As String
-        Dim txt As String, pg As Integer, p1 As String(), i As Integer, z As Integer
+        Dim txt As String, pg As Integer, p1 As String(), i As Integer
 
         dat(0) = ""
         dat(1) = ""
@@ -525,7 +525,7 @@ Partial Public Class MainWindow
 
 #Region "---履歴ファイル処理"
     Private Sub SaveRireki()
-        Dim txt As String, line As String, mxcnt As Integer, nwcnt As Integer
+        Dim txt As String, mxcnt As Integer
         Dim files As String = Application.ResourceAssembly.Location
         txt = Mid(files, 1, files.LastIndexOf("\") + 1)
         Try
@@ -1140,7 +1140,7 @@ Partial Public Class MainWindow
     End Function
 
     Private Sub Button19_Click(sender As Object, e As Windows.RoutedEventArgs) Handles Button19.Click
-        Dim bs As Byte() = System.IO.File.ReadAllBytes(TextBox3.Text), dmy_len As Integer
+        Dim bs As Byte() = System.IO.File.ReadAllBytes(TextBox3.Text)
         ' The first field starts at byte 50 (41+9), and its length comes from byte 42 minus 1,
         ' following the same layout as NextPointStr.
         Dim iStart As Integer = 41, dmy_c As Integer = Val(bs(iStart + 1)) - 1, dmy As Integer = iStart + 9
@@ -1301,7 +1301,7 @@ Partial Public Class MainWindow
 
     Private Sub ChangeKeyMoji(p As Integer)
         Dim btn As Button
-        Dim nowtxt As String, nowkey As String
+        Dim nowkey As String
         Dim t() As String
         ' Only acts when the mode actually changes. p=0 shows the kana half of each KanaEisu
         ' entry and p=1 the alphanumeric half; a button whose half is empty is hidden.
