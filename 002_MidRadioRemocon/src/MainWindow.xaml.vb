@@ -334,7 +334,7 @@ Partial Public Class MainWindow
         Dim key As String, i As Integer, j As Integer
         Dim st1, st2 As Integer
         Dim nEvent As rireki
-        Dim I3 As Integer = 0
+        Dim nEventIndex As Integer = 0
 
         dat(0) = ""
         dat(1) = ""
@@ -378,7 +378,7 @@ Partial Public Class MainWindow
                 Dim nowEvent As rireki = DataGrid1.Items(it2)
 
                 If (nEvent.song = nowEvent.song) And (nEvent.artist = nowEvent.artist) And (nEvent.id = nowEvent.id) Then
-                    I3 = it2
+                    nEventIndex = it2
                     Exit For
                 End If
             Next
@@ -393,7 +393,7 @@ Partial Public Class MainWindow
         ElseIf p2(3) = ListSortDirection.Ascending Then
             DataGrid1.SelectedIndex = DataGrid1.Items.Count - 1
         ElseIf p2(2) = ListSortDirection.Ascending Or p2(2) = ListSortDirection.Descending Then
-            DataGrid1.SelectedIndex = I3
+            DataGrid1.SelectedIndex = nEventIndex
         Else
             DataGrid1.SelectedIndex = it1
         End If
@@ -1122,18 +1122,18 @@ Partial Public Class MainWindow
     End Function
 
     ''' <summary>
-    ''' Returns dmy_len bytes starting at dmy, then advances to the next field. That field's
+    ''' Returns fieldLen bytes starting at pos, then advances to the next field. That field's
     ''' length is the byte one past the end of this field, minus 1, and it starts 9 bytes after
-    ''' this field ends. Example: dmy=50 and len=10 return bytes 50–59, read the length at byte
-    ''' 61 and move to 69. Returns Nothing, without advancing, once that length byte would lie
-    ''' past the end of the array.
+    ''' this field ends. Example: pos=50 and fieldLen=10 return bytes 50–59, read the length at
+    ''' byte 61 and move to 69. Returns Nothing, without advancing, once that length byte would
+    ''' lie past the end of the array.
     ''' </summary>
-    Private Function NextPointStr(bs() As Byte, ByRef dmy As Integer, ByRef dmy_len As Integer) As String
-        Dim rtn As String = MidB(bs, dmy, dmy_len)
-        If dmy + dmy_len + 1 < bs.Length Then
-            Dim nextLen As Integer = Val(bs(dmy + dmy_len + 1)) - 1
-            dmy = dmy + dmy_len + 9
-            dmy_len = nextLen
+    Private Function NextPointStr(bs() As Byte, ByRef pos As Integer, ByRef fieldLen As Integer) As String
+        Dim rtn As String = MidB(bs, pos, fieldLen)
+        If pos + fieldLen + 1 < bs.Length Then
+            Dim nextLen As Integer = Val(bs(pos + fieldLen + 1)) - 1
+            pos = pos + fieldLen + 9
+            fieldLen = nextLen
             Return rtn
         End If
         Return Nothing
@@ -1143,20 +1143,20 @@ Partial Public Class MainWindow
         Dim bs As Byte() = System.IO.File.ReadAllBytes(TextBox3.Text)
         ' The first field starts at byte 50 (41+9), and its length comes from byte 42 minus 1,
         ' following the same layout as NextPointStr.
-        Dim iStart As Integer = 41, dmy_c As Integer = Val(bs(iStart + 1)) - 1, dmy As Integer = iStart + 9
+        Dim iStart As Integer = 41, fieldLen As Integer = Val(bs(iStart + 1)) - 1, pos As Integer = iStart + 9
         Dim tm As DateTime = DateTime.Now, str, txt, mds1, mds2, key As String, cnt As Integer = 0
         ' Each record is a link, a song and an artist, followed by five fields that are
         ' skipped. Any exception, such as reading past the end of the array, ends the import
         ' with whatever has been read so far.
         Do
             Try
-                str = NextPointStr(bs, dmy, dmy_c)
+                str = NextPointStr(bs, pos, fieldLen)
                 ' In VB, comparing with Nothing is also true for "", so an empty link field
                 ' ends the import too.
                 If str = Nothing Then Exit Do
                 mds2 = Mid(str, InStr(str, "id=") + 3)
-                mds1 = NextPointStr(bs, dmy, dmy_c)
-                txt = NextPointStr(bs, dmy, dmy_c)
+                mds1 = NextPointStr(bs, pos, fieldLen)
+                txt = NextPointStr(bs, pos, fieldLen)
                 ' Only records whose link contains this prefix are imported. The other fields
                 ' of a skipped record are still read so the position stays aligned.
                 If InStr(str, "mrtps://www.music-eclub.com") > 0 Then
@@ -1170,11 +1170,11 @@ Partial Public Class MainWindow
                     If dic_cnt.ContainsKey(key) = False Then dic_cnt(key) = 0
                     dic_cnt(key) += 1
                 End If
-                NextPointStr(bs, dmy, dmy_c)
-                NextPointStr(bs, dmy, dmy_c)
-                NextPointStr(bs, dmy, dmy_c)
-                NextPointStr(bs, dmy, dmy_c)
-                NextPointStr(bs, dmy, dmy_c)
+                NextPointStr(bs, pos, fieldLen)
+                NextPointStr(bs, pos, fieldLen)
+                NextPointStr(bs, pos, fieldLen)
+                NextPointStr(bs, pos, fieldLen)
+                NextPointStr(bs, pos, fieldLen)
             Catch ex As Exception
                 Exit Do
             End Try
